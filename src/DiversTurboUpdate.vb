@@ -499,7 +499,7 @@ Module DiversTurboUpdate
     Public Function MAJFaireInstallation(ByVal intInstallation As Integer) As Boolean
         Try
 
-            Dim FichierIni As String = System.IO.Path.Combine(Application.StartupPath, "BPEuro.ini")
+            Dim FichierIni As String = System.IO.Path.Combine(Application.StartupPath, "bpeuro.ini")
 
             ' Ecriture en section GENERAL de la variable InstallationMAJ
             EcrireFichierINI(FichierIni, _
@@ -516,7 +516,7 @@ Module DiversTurboUpdate
             Dim FichierIni As String
             Dim strNumRemisEnTropConso As String = ""
 
-            FichierIni = System.IO.Path.Combine(Application.StartupPath, "BPEuro.ini")
+            FichierIni = System.IO.Path.Combine(Application.StartupPath, "bpeuro.ini")
 
             If intNBEssais = -1 Then
                 strNumRemisEnTropConso = LireFichierINI(FichierIni, _
@@ -541,22 +541,6 @@ Module DiversTurboUpdate
 #End Region
 
 #Region "Code de lecture/ecriture dans les fichiers INI"
-
-    Private Declare Function GetPrivateProfileString Lib "kernel32" _
-    Alias "GetPrivateProfileStringA" _
-    (ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, _
-    ByVal lpDefault As String, _
-    ByVal lpReturnedString As StringBuilder, _
-    ByVal nSize As Int32, _
-    ByVal lpFileName As String) As Int32
-
-    Private Declare Function WritePrivateProfileString Lib "kernel32" _
-   Alias "WritePrivateProfileStringA" _
-    (ByVal lpApplicationName As String, _
-    ByVal lpKeyName As String, _
-    ByVal lpString As String, _
-    ByVal lpFileName As String) As Long
 
     Private Const MAX_ENTRY As Integer = 32768
 
