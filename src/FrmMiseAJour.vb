@@ -91,8 +91,8 @@ Public Class FrmMiseAJour
             If Not Get_NumeroVersionGlobale() Then
                 Throw New Exception("Erreur lors de la récupération du numéro de version globale. Vérifiez votre connexion Internet")
             Else
-                If Not Directory.Exists(Application.StartupPath & "\Turboupdate\" & gVersion_Globale) Then
-                    Directory.CreateDirectory(Application.StartupPath & "\Turboupdate\" & gVersion_Globale)
+                If Not Directory.Exists(Application.StartupPath & "\TurboUpdate\" & gVersion_Globale) Then
+                    Directory.CreateDirectory(Application.StartupPath & "\TurboUpdate\" & gVersion_Globale)
                 End If
             End If
 
@@ -412,14 +412,14 @@ Public Class FrmMiseAJour
     Public Sub TurboUpdateSilent_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles TurboUpdateSilent.DoubleClick
         If Not (blnFormEnSavoirPlusLancee) Then
             blnFormEnSavoirPlusLancee = True
-            Dim EnSavoirPlus As New FormEnSavoirPlus
+            Dim EnSavoirPlus As New FormAPropos
             EnSavoirPlus.ShowDialog()
             blnFormEnSavoirPlusLancee = False
         End If
     End Sub
 
     Private Sub EnSavoirPlus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EnSavoirPlus.Click
-        Dim EnSavoirPlus As New FormEnSavoirPlus
+        Dim EnSavoirPlus As New FormAPropos
         EnSavoirPlus.ShowDialog()
     End Sub
 

@@ -418,6 +418,15 @@ Module Internet
 
     End Function
 
+    'Vérifie auprès du serveur que le numéro de série est habilité à utiliser le module
+    Public Function Controle_Habilitation(ByVal Numero_Serie As String, ByVal NumeroModule As Integer) As Boolean
+
+        Dim CodeRetour As String = OpenUrl(ServeurWeb & "habilitation.php?numero_serie=" & Numero_Serie & "&module=" & NumeroModule)
+
+        Return CodeRetour = "OK"
+
+    End Function
+
     'Renvoie la liste des MAJ
     Public Function Get_Liste_Version_Fichier() As Boolean
 
