@@ -314,11 +314,11 @@ Module Internet
             myHttpWebRequest = CType(WebRequest.Create(DestURL), System.Net.HttpWebRequest) 'crée une requete Internet vers le serveur
             myHttpWebRequest.Method = "POST"
             myHttpWebRequest.ContentType = "multipart/form-data; boundary=---------------------------0123456789012"
-            myHttpWebRequest.ContentLength = PostData.Length
 
             Dim ptr As New System.Text.UnicodeEncoding
             PostBytes = ptr.GetBytes(PostData)
             PostBytes = System.Text.Encoding.Convert(System.Text.Encoding.Unicode, System.Text.Encoding.Default, PostBytes)
+            myHttpWebRequest.ContentLength = PostBytes.Length
 
             myRequestStream = myHttpWebRequest.GetRequestStream() 'crée un flux de requête
             myRequestStream.Write(PostBytes, 0, PostBytes.Length) 'écrit les données envoyées

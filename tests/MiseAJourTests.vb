@@ -143,12 +143,14 @@ Public Class MiseAJourTests
                                                  contexte.Response.OutputStream.Write(reponse, 0, reponse.Length)
                                                  contexte.Response.Close()
                                              End Sub)
-            File.WriteAllText(Fichier("envoi.txt"), "contenu envoye")
-            Assert.Equal("RECU", UploadFile("http://127.0.0.1:" & port & "/envoi.php", Fichier("envoi.txt")))
-            reception.Wait()
+            File.WriteAllText(Fichier("envoi.txt"), "Élève à l'école")
+            ' On a fault, UploadFile's Catch opens a message box that waits for a click: it runs beside the test.
+            Dim envoi As Task(Of String) = Task.Run(Function() UploadFile("http://127.0.0.1:" & port & "/envoi.php", Fichier("envoi.txt")))
+            Assert.True(reception.Wait(60000))
+            Assert.Contains("filename=""envoi.txt""", recu)
+            Assert.Contains(vbCrLf & vbCrLf & "Élève à l'école" & vbCrLf & "-----------------------------0123456789012--" & vbCrLf, recu)
+            Assert.Equal("RECU", envoi.Result)
         End Using
-        Assert.Contains("filename=""envoi.txt""", recu)
-        Assert.Contains(vbCrLf & vbCrLf & "contenu envoye" & vbCrLf, recu)
     End Sub
 
     <Fact>
