@@ -31,7 +31,7 @@ End Class
 Public Class MiseAJourTests
     Implements IClassFixture(Of ServeurDeTest)
 
-    Private Shared ReadOnly Publies As String() = {"Exemple.txt", "Modeles.ACCDB", "Notes.txt"}
+    Private Shared ReadOnly Publies As String() = {"Exemple.txt", "Modèles.ACCDB", "Notes.txt"}
     Private ReadOnly Serveur As ServeurDeTest
 
     ' bpeuro.ini points at the stand-in server; the published files and the cache are gone.
@@ -108,8 +108,8 @@ Public Class MiseAJourTests
         Finally
             blTelech_donnees = False
         End Try
-        Assert.Equal({"Modeles.ACCDB"}, gListe_Fichier_A_Installer.Select(Function(f) f.Nom_Fichier))
-        Assert.Equal({"Modeles.ACCDB"}, Directory.GetFiles(Path.Combine(Dossier, "TurboUpdate", gVersion_Globale)).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".zip")))
+        Assert.Equal({"Modèles.ACCDB"}, gListe_Fichier_A_Installer.Select(Function(f) f.Nom_Fichier))
+        Assert.Equal({"Modèles.ACCDB"}, Directory.GetFiles(Path.Combine(Dossier, "TurboUpdate", gVersion_Globale)).Select(Function(f) Path.GetFileName(f)).Where(Function(f) Not f.EndsWith(".zip")))
     End Sub
 
     <Fact>

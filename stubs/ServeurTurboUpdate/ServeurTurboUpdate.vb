@@ -45,7 +45,8 @@ Module ServeurTurboUpdate
             Case "/version.php"
                 Envoyer(contexte, Encoding.ASCII.GetBytes(VersionGlobale()))
             Case "/liste_maj.php"
-                Envoyer(contexte, Encoding.UTF8.GetBytes(ListeMAJ()))
+                ' In Windows-1252, the code page that TurboUpdate reads every answer in (OpenUrl's Chr).
+                Envoyer(contexte, Encoding.GetEncoding(1252).GetBytes(ListeMAJ()))
             Case "/file_attente.php"
                 Envoyer(contexte, Encoding.ASCII.GetBytes(Attente(requete)))
             Case "/habilitation.php"
