@@ -153,9 +153,17 @@ Public Class MiseAJourTests
         End Using
     End Sub
 
+    ' The self-update: the embedded helper is written beside the program, then, started as Lancement_Mise_A_Jour
+    ' starts it, moves the new module over the old one.
     <Fact>
     Public Sub LaMiseAJourDuModuleEcritLeProgrammeEmbarque()
-        gListe_Fichier_A_Installer = New List(Of Cls_Fichier_A_Mettre_A_Jour) From {New Cls_Fichier_A_Mettre_A_Jour("MiseAJour.exe", "Module_MiseAjour2")}
+        gVersion_Globale = "7"
+        Dim nouveau As String = Path.Combine(Dossier, "TurboUpdate", "7", "Outil.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(nouveau))
+        File.WriteAllText(nouveau, "nouveau module")
+        File.WriteAllText(Fichier("Outil.txt"), "ancien module")
+        File.WriteAllText(Fichier("Liste_MAJ.XML"), "<Liste_MAJ><Fichier><Nom>Outil.txt</Nom><MAJ>Module_MiseAjour2</MAJ></Fichier></Liste_MAJ>")
+        gListe_Fichier_A_Installer = New List(Of Cls_Fichier_A_Mettre_A_Jour) From {New Cls_Fichier_A_Mettre_A_Jour("Outil.txt", "Module_MiseAjour2")}
         FlagMAJonQuit = False
         Assert.True(Installation_Mise_A_Jour())
         Assert.True(FlagMAJonQuit)
@@ -164,6 +172,9 @@ Public Class MiseAJourTests
             embarque.CopyTo(copie)
             Assert.Equal(copie.ToArray(), File.ReadAllBytes(Fichier("MAJTurboMAJ2009.exe")))
         End Using
+        Shell(Application.StartupPath & "\MAJTurboMAJ2009.exe " & gVersion_Globale, AppWinStyle.NormalFocus, False, -1)
+        Attendre(Function() Not File.Exists(nouveau))
+        Assert.Equal("nouveau module", File.ReadAllText(Fichier("Outil.txt")))
     End Sub
 
 End Class

@@ -7,7 +7,8 @@ Imports System.IO
 Module MAJTurboMAJ2009
 
     Sub Main(ByVal args() As String)
-        Dim dossier As String = AppDomain.CurrentDomain.BaseDirectory
+        ' Its folder, from the path it was started by, a backslash read as a folder separator as on Windows.
+        Dim dossier As String = Path.GetDirectoryName(Path.GetFullPath(Environment.GetCommandLineArgs()(0).Replace("\"c, Path.DirectorySeparatorChar)))
         Dim liste As New DataSet
         liste.ReadXml(Path.Combine(dossier, "Liste_MAJ.XML"))
         If liste.Tables.Count = 0 Then Return
