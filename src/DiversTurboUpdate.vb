@@ -112,8 +112,8 @@ Module DiversTurboUpdate
             Cache = FileVersionInfo.GetVersionInfo(Repertoire & Fichier)
             If Cache.ProductVersion = "" Then
                 ' Le fichier existe mais il n'est pas versionné : comparaison des dates
-                If System.IO.File.GetLastWriteTime(Repertoire & Fichier).DayOfYear >= _
-                                    DateModification.DayOfYear Then
+                If System.IO.File.GetLastWriteTime(Repertoire & Fichier).Date >= _
+                                    DateModification.Date Then
                     ' La version en cache est plus récente donc pas de nécessité de la télécharger
                     TestDejaEnCache = True
                 Else
@@ -161,8 +161,11 @@ Module DiversTurboUpdate
                 ControleMAJ = False
             End If
         Else
-            ' Le fichier est versionné
-            If Fichier_Local.ProductVersion < Version Then
+            ' Le fichier est versionné : comparaison en nombres (9.x < 10.x), en texte si une version ne se lit pas ainsi
+            Dim VersionLocale As System.Version = Nothing, VersionServeur As System.Version = Nothing
+            If System.Version.TryParse(Fichier_Local.ProductVersion, VersionLocale) AndAlso System.Version.TryParse(Version, VersionServeur) Then
+                ControleMAJ = VersionLocale < VersionServeur
+            ElseIf Fichier_Local.ProductVersion < Version Then
                 ControleMAJ = True
             Else
                 ControleMAJ = False
@@ -245,9 +248,7 @@ Module DiversTurboUpdate
                         'Enregistrement de la DLL distante
                         Try
                             Shell("regsvr32 /s """ & Fich_Destination & AppExe & """")
-                            Return True
                         Catch ex As Exception
-                            Return True
                         End Try
 
 
@@ -505,6 +506,7 @@ Module DiversTurboUpdate
             EcrireFichierINI(FichierIni, _
                                     "GENERAL", "InstallationMAJ", _
                                     intInstallation)
+            Return True
 
         Catch ex As Exception
             Return False
@@ -566,7 +568,7 @@ Module DiversTurboUpdate
                                     ByVal Entete As String, _
                                     ByVal Variable As String, _
                                     ByVal Valeur As String) As Long
-        WritePrivateProfileString(Entete, Variable, Valeur, strCheminFichier)
+        Return WritePrivateProfileString(Entete, Variable, Valeur, strCheminFichier)
     End Function
 
 #End Region

@@ -151,8 +151,8 @@ Module Internet
         Dim byteactuels As Double
         Dim fileResultBase As FileStream
         Dim myHttpWebRequest As Net.HttpWebRequest
-        Dim myHttpWebResponse As HttpWebResponse
-        Dim streamResponse As IO.Stream
+        Dim myHttpWebResponse As HttpWebResponse = Nothing
+        Dim streamResponse As IO.Stream = Nothing
 
         Dim bSuccess As Boolean = False
 
@@ -249,6 +249,10 @@ Module Internet
         Catch ex As Exception
                 Ecrit_Log("Download URL Exception : " & ex.Message)
                 Return False
+        Finally
+            fileResultBase.Close()
+            If streamResponse IsNot Nothing Then streamResponse.Close()
+            If myHttpWebResponse IsNot Nothing Then myHttpWebResponse.Close()
         End Try
 
         'Remettre la progressBar en fond bleu

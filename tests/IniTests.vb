@@ -18,7 +18,7 @@ Public Class IniTests
     <Fact>
     Public Sub MAJFaireInstallationEcritDansLeFichierDIniFileEtGardeLesAutresLignes()
         EcrireBpeuro("[GENERAL]", "DernMiseAJour=12/15/2026", "[INTERNET]", "TIMEOUT=5000")
-        MAJFaireInstallation(1)
+        Assert.True(MAJFaireInstallation(1))
         Assert.Equal({"[GENERAL]", "DernMiseAJour=12/15/2026", "InstallationMAJ=1", "[INTERNET]", "TIMEOUT=5000"}, File.ReadAllLines(Fichier("bpeuro.ini")))
     End Sub
 

@@ -99,6 +99,45 @@ Public Class MiseAJourTests
         Assert.False(MiseAJourNecessaire())
     End Sub
 
+    ' Tests.exe is version 9.0.0 (Tests.vbproj): 10.0.0 is newer. A cached file from last December is older than a
+    ' file published in January.
+    <Fact>
+    Public Sub LesVersionsSeComparentEnNombresEtLesDatesAvecLeurAnnee()
+        Assert.True(ControleMAJ("Tests.exe", "10.0.0", Now))
+        Assert.False(ControleMAJ("Tests.exe", "9.0.0", Now))
+        gVersion_Globale = "7"
+        Dim cache As String = Path.Combine(Dossier, "TurboUpdate", "7", "Notes.txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(cache))
+        File.WriteAllText(cache, "en cache")
+        File.SetLastWriteTime(cache, New Date(2025, 12, 20))
+        Assert.False(TestDejaEnCache("Notes.txt", "", New Date(2026, 1, 10)))
+        Assert.True(TestDejaEnCache("Notes.txt", "", New Date(2025, 12, 20, 8, 0, 0)))
+    End Sub
+
+    ' regsvr32 can't be had here: the Regsvr file is put in place, then the files listed after it.
+    <Fact>
+    Public Sub LInstallationContinueApresUnFichierRegsvr()
+        gVersion_Globale = "7"
+        Dim cache As String = Path.Combine(Dossier, "TurboUpdate", "7")
+        Directory.CreateDirectory(cache)
+        File.WriteAllText(Path.Combine(cache, "Composant.ocx"), "composant")
+        File.WriteAllText(Path.Combine(cache, "Notes.txt"), "suite")
+        gListe_Fichier_A_Installer = New List(Of Cls_Fichier_A_Mettre_A_Jour) From {New Cls_Fichier_A_Mettre_A_Jour("Composant.ocx", "Regsvr"), New Cls_Fichier_A_Mettre_A_Jour("Notes.txt", "Gamme_Entreprise")}
+        Assert.True(Installation_Mise_A_Jour())
+        Assert.Equal("composant", File.ReadAllText(Fichier("Composant.ocx")))
+        Assert.Equal("suite", File.ReadAllText(Fichier("Notes.txt")))
+    End Sub
+
+    ' A download that the user stops leaves its file closed.
+    <Fact>
+    Public Sub UnTelechargementInterrompuFermeSonFichier()
+        Dim zip As String = Fichier("interrompu.zip")
+        Interruption_Utilisateur = True
+        Assert.False(DownloadUrl(Serveur.Adresse & "telechargement/Notes.txt.zip", zip))
+        File.Open(zip, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
+        File.Delete(zip)
+    End Sub
+
     <Fact>
     Public Sub LeTelechargementDesDonneesNePrendQueLeFichierAccdb()
         PreparerTelechargement()
