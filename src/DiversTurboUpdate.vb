@@ -485,6 +485,7 @@ Module DiversTurboUpdate
                     Return False
                 Finally
                     EcrireFichier.Close()
+                    MASortie.Close()
                 End Try
             End If
         Next

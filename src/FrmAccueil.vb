@@ -45,6 +45,7 @@ Public Class FrmAccueil
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim frm As New FormAPropos
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
 End Class

@@ -414,6 +414,7 @@ Public Class FrmMiseAJour
             blnFormEnSavoirPlusLancee = True
             Dim EnSavoirPlus As New FormAPropos
             EnSavoirPlus.ShowDialog()
+            EnSavoirPlus.Dispose()
             blnFormEnSavoirPlusLancee = False
         End If
     End Sub
@@ -421,6 +422,7 @@ Public Class FrmMiseAJour
     Private Sub EnSavoirPlus_Click(ByVal sender As Object, ByVal e As EventArgs) Handles EnSavoirPlus.Click
         Dim EnSavoirPlus As New FormAPropos
         EnSavoirPlus.ShowDialog()
+        EnSavoirPlus.Dispose()
     End Sub
 
 #End Region

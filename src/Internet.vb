@@ -16,8 +16,8 @@ Module Internet
         Dim bytes(999) As Byte
         Dim nbread As Integer
         Dim myHttpWebRequest As Net.HttpWebRequest
-        Dim myHttpWebResponse As HttpWebResponse
-        Dim streamResponse As IO.Stream
+        Dim myHttpWebResponse As HttpWebResponse = Nothing
+        Dim streamResponse As IO.Stream = Nothing
         Dim i As Integer
         Dim strReturnURL As String
         Dim bErreur As Boolean = False
@@ -66,6 +66,9 @@ Module Internet
         Catch ex As Exception
                 Ecrit_Log("Download URL Exception : " & ex.Message)
                 Return "Erreur Internet : Connexion impossible vers le serveur. " & vbCrLf & vbCrLf & "Message d'erreur : " & vbCrLf & ex.Message
+        Finally
+            If streamResponse IsNot Nothing Then streamResponse.Close()
+            If myHttpWebResponse IsNot Nothing Then myHttpWebResponse.Close()
         End Try
 
         Ecrit_Log("<-- " & strReturnURL)
@@ -375,8 +378,7 @@ Module Internet
         Try
             SourceStream = New FileStream(FileName, FileMode.Open) 'ouvre le fichier
         Catch ex As Exception
-            XtraMessageBox.Show(ex.Message)
-            End
+            Throw
         End Try
 
         FileSize = FileLen(FileName) 'determine la taille du fichier

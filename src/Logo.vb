@@ -60,7 +60,7 @@ Module Logo
         Dim strFichierIni As String = System.IO.Path.Combine(Application.StartupPath, "logo.ini")
 
         If File.Exists(strFichierIni) Then
-            gintLogoPackage = LireFichierINI(strFichierIni, "LOGO", "Logo", "")
+            gintLogoPackage = LireFichierINI(strFichierIni, "LOGO", "Logo", "-1")
             gstrAdresseWeb = LireFichierINI(strFichierIni, "LOGO", "AdresseWeb", "")
         Else
             gintLogoPackage = -1
