@@ -375,11 +375,7 @@ Module Internet
         Dim Bytes() As Byte
         Dim Resultat As String
 
-        Try
-            SourceStream = New FileStream(FileName, FileMode.Open) 'ouvre le fichier
-        Catch ex As Exception
-            Throw
-        End Try
+        SourceStream = New FileStream(FileName, FileMode.Open) 'ouvre le fichier
 
         FileSize = FileLen(FileName) 'determine la taille du fichier
 
