@@ -178,7 +178,7 @@ Module DiversTurboUpdate
         Dim Repertoire As String
         Dim binstallok As Boolean = True
         Dim Fich_Destination As String
-        Dim EcritureIni As String
+        Dim ModeMAJ As String
         Dim AppExe As String
 
         Repertoire = Application.StartupPath & "\TurboUpdate\" & gVersion_Globale & "\"
@@ -186,19 +186,19 @@ Module DiversTurboUpdate
         Fich_Destination = Application.StartupPath & "\"
 
         Try
-            Dim gListe_Fichier_Temp As Cls_Fichier_A_Mettre_A_Jour
+            Dim Fichier_A_Installer As Cls_Fichier_A_Mettre_A_Jour
 
-            For Each gListe_Fichier_Temp In gListe_Fichier_A_Installer
+            For Each Fichier_A_Installer In gListe_Fichier_A_Installer
                 FormMiseAjour.BgwReception.ReportProgress(-1, clsDonneesUtilisateurAAfficherFrmMiseAJour)
 
                 Application.DoEvents()
 
-                EcritureIni = gListe_Fichier_Temp.Mode_MAJ
+                ModeMAJ = Fichier_A_Installer.Mode_MAJ
 
                 ' le dir du fichier temporaire "fichier.ext.maj"
-                AppExe = gListe_Fichier_Temp.Nom_Fichier
+                AppExe = Fichier_A_Installer.Nom_Fichier
 
-                Select Case EcritureIni
+                Select Case ModeMAJ
                     Case "Fichier" ' Cas normal
 
                         If File.Exists(AppExe) Then
@@ -327,10 +327,10 @@ Module DiversTurboUpdate
             'Si c'est le cas on affiche un message
             ' On retourne Ok pour lancer les appli
 
-            Dim blRepTurboUpd As String = Application.StartupPath & "\TurboUpdate\"
+            Dim strRepTurboUpd As String = Application.StartupPath & "\TurboUpdate\"
 
-            If Not Directory.Exists(blRepTurboUpd) Then
-                Directory.CreateDirectory(blRepTurboUpd)
+            If Not Directory.Exists(strRepTurboUpd) Then
+                Directory.CreateDirectory(strRepTurboUpd)
             End If
 
 
@@ -385,14 +385,14 @@ Module DiversTurboUpdate
                 Case "SILENT"
                     Dim FichierIni As String = System.IO.Path.Combine(Application.StartupPath, "TurboUpdate.ini")
                     Dim DateHeureDernUtilisation As String = LireFichierINI(FichierIni, "TURBOUPDATE", "DateHeureDernUtilisation", "")
-                    Dim DemarreHandicap As Boolean = True
+                    Dim DemarreTimerConnexion As Boolean = True
                     If System.IO.File.Exists(FichierIni) Then
                         If IsDate(DateHeureDernUtilisation) Then
                             Dim autreDate As DateTime = Date.Parse(DateHeureDernUtilisation)
                             If DateDiff(DateInterval.Minute, autreDate, Date.Now) < 10 Then
                                 'Même si le service n'est pas présent (trop de mise à jour en cours car le timer est coupé lors de la mise à jour),
                                 'en coupant ici l'affichage, le batch de mise à jour n'est pas effectué.
-                                DemarreHandicap = False
+                                DemarreTimerConnexion = False
                             End If
                         End If
                     End If
@@ -403,7 +403,7 @@ Module DiversTurboUpdate
                     FormMiseAjour.WindowState = FormWindowState.Minimized
 
                     ' Lancement du timer
-                    If DemarreHandicap Then
+                    If DemarreTimerConnexion Then
                         TimerConnexion.Interval = 5 * 60 * 1000
                         TimerConnexion.Enabled = True
                         TimerConnexion.Start()
@@ -453,7 +453,7 @@ Module DiversTurboUpdate
 
         Dim lNom As String
 
-        Dim MASortie As System.IO.Stream
+        Dim FluxRessource As System.IO.Stream
 
         Dim FichierSortie As String
 
@@ -464,7 +464,7 @@ Module DiversTurboUpdate
         ' il phase d'être un fichier ressource deportée
         For Each lNom In MonAssembly.GetManifestResourceNames()
             If InStr(LCase(lNom), "majturbomaj2009.exe") <> 0 Then
-                MASortie = MonAssembly.GetManifestResourceStream(lNom)
+                FluxRessource = MonAssembly.GetManifestResourceStream(lNom)
 
                 FichierSortie = IO.Path.Combine(Application.StartupPath, Replace(lNom, "MiseAJour.", "", , , CompareMethod.Text))
 
@@ -474,18 +474,18 @@ Module DiversTurboUpdate
 
                 EcrireFichier = New BinaryWriter(File.Open(FichierSortie, FileMode.Create))
                 Try
-                    Dim RendreFichier As New BinaryReader(MASortie, System.Text.Encoding.Default)
+                    Dim LectureRessource As New BinaryReader(FluxRessource, System.Text.Encoding.Default)
                     Dim contenu As Byte()
                     Do
-                        contenu = RendreFichier.ReadBytes(1024)
+                        contenu = LectureRessource.ReadBytes(1024)
                         EcrireFichier.Write(contenu)
-                    Loop Until RendreFichier.PeekChar() = -1
+                    Loop Until LectureRessource.PeekChar() = -1
                     Return True
                 Catch ex As Exception
                     Return False
                 Finally
                     EcrireFichier.Close()
-                    MASortie.Close()
+                    FluxRessource.Close()
                 End Try
             End If
         Next
@@ -517,16 +517,16 @@ Module DiversTurboUpdate
     Public Sub MAJNBEssais(Optional ByVal intNBEssais As Int32 = -1)
         Try
             Dim FichierIni As String
-            Dim strNumRemisEnTropConso As String = ""
+            Dim strNBEssais As String = ""
 
             FichierIni = System.IO.Path.Combine(Application.StartupPath, "bpeuro.ini")
 
             If intNBEssais = -1 Then
-                strNumRemisEnTropConso = LireFichierINI(FichierIni, _
+                strNBEssais = LireFichierINI(FichierIni, _
                                                             "GENERAL", "NBEssaisMAJ")
 
-                If strNumRemisEnTropConso <> "" Then
-                    intNBEssais = CInt(strNumRemisEnTropConso) + 1
+                If strNBEssais <> "" Then
+                    intNBEssais = CInt(strNBEssais) + 1
                 Else
                     intNBEssais = 1
                 End If

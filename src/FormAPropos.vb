@@ -42,7 +42,7 @@ Partial Public Class FormAPropos
 
     End Sub
 
-    Private Sub LinkLabel1_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lbURLGroupe.LinkClicked
+    Private Sub lbURLGroupe_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lbURLGroupe.LinkClicked
 
         Dim lstrAdresseWeb As String
 

@@ -29,13 +29,13 @@ Public Class FrmAccueil
 
     Private Sub FrmAccueil_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            Dim Datev2 As Date 'Date Attendu
+            Dim DateDernMiseAJour As Date 'Date Attendu
             ' The setting is read as month/day/year. A missing or malformed value throws and is
             ' ignored here, leaving the label blank.
-            Dim tactuel() As String = Split(LireFichierINI(IniFile, "GENERAL", "DernMiseAJour", ""), "/")
+            Dim PartiesDate() As String = Split(LireFichierINI(IniFile, "GENERAL", "DernMiseAJour", ""), "/")
             ' Date takes year, month, day, hence the reordering of parts 2, 0, 1.
-            Datev2 = New Date(CInt(tactuel(2)), CInt(tactuel(0)), CInt(tactuel(1)))
-            LblDateDernierMAJ.Text = "Dernière Mise à jour effectuée le : " & CStr(Datev2)
+            DateDernMiseAJour = New Date(CInt(PartiesDate(2)), CInt(PartiesDate(0)), CInt(PartiesDate(1)))
+            LblDateDernierMAJ.Text = "Dernière Mise à jour effectuée le : " & CStr(DateDernMiseAJour)
 
         Catch ex As Exception
 

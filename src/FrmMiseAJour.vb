@@ -491,19 +491,19 @@ Public Class FrmMiseAJour
             'envoyer le code d'arrêt dès l'attente que le verrou soit ouvert
             retourListe = Internet.OpenUrl(ServeurWeb & "file_attente.php?&numero_serie=" & Numero_Serie & "&version_arret=OK&type_suite=SEV2")
 
-            Dim toto() As String = Split(retourListe, "::")
+            Dim ReceptionTableau() As String = Split(retourListe, "::")
 
-            If toto(0) = "ARRET" Then
+            If ReceptionTableau(0) = "ARRET" Then
 
                 objctRetour.blnOK = False
                 objctRetour.strTextEtat = "ARRET"
 
-            ElseIf toto(0) = "OK" Then
+            ElseIf ReceptionTableau(0) = "OK" Then
 
-                If toto.Length = 2 Then
+                If ReceptionTableau.Length = 2 Then
 
-                    If toto(1) <> "" Then
-                        ServeurWebTelechargement = toto(1)
+                    If ReceptionTableau(1) <> "" Then
+                        ServeurWebTelechargement = ReceptionTableau(1)
                         objctRetour.blnOK = True
                         objctRetour.strTextEtat = "OK"
                         objctRetour.strTextTooltip = "Téléchargement en cours ..."
@@ -517,14 +517,14 @@ Public Class FrmMiseAJour
                     objctRetour.strTextEtat = "ERREUR_SERVEUR_TELECHARGEMENT"
 
                 End If
-            ElseIf toto(0) = "NOK" AndAlso toto.Length = 3 Then
+            ElseIf ReceptionTableau(0) = "NOK" AndAlso ReceptionTableau.Length = 3 Then
                 'Verif la taille 3 la position 1 numerique et non vide
-                If toto(1) <> "" AndAlso IsNumeric(toto(1)) Then
+                If ReceptionTableau(1) <> "" AndAlso IsNumeric(ReceptionTableau(1)) Then
                     'RECUP Temps attente et position
                     objctRetour.blnOK = False
                     objctRetour.strTextEtat = "ATTENTE"
-                    objctRetour.Temps_Attente = CType(toto(1), Long)
-                    objctRetour.strTextTooltip = "Position dans la file d'attente : " & toto(2)
+                    objctRetour.Temps_Attente = CType(ReceptionTableau(1), Long)
+                    objctRetour.strTextTooltip = "Position dans la file d'attente : " & ReceptionTableau(2)
 
                 Else
                     objctRetour.blnOK = False

@@ -322,8 +322,8 @@ Module Internet
             myHttpWebRequest.Method = "POST"
             myHttpWebRequest.ContentType = "multipart/form-data; boundary=---------------------------0123456789012"
 
-            Dim ptr As New System.Text.UnicodeEncoding
-            PostBytes = ptr.GetBytes(PostData)
+            Dim EncodageUnicode As New System.Text.UnicodeEncoding
+            PostBytes = EncodageUnicode.GetBytes(PostData)
             PostBytes = System.Text.Encoding.Convert(System.Text.Encoding.Unicode, System.Text.Encoding.Default, PostBytes)
             myHttpWebRequest.ContentLength = PostBytes.Length
 
@@ -398,8 +398,8 @@ Module Internet
         End If
 
         Try
-            Dim Proxy0 As ClassProxy = New ClassProxy(FormEnCours)
-            System.Net.WebRequest.DefaultWebProxy = Proxy0.Detection(TestProxy, "http://update.client-portal.example")
+            Dim ClsProxy As ClassProxy = New ClassProxy(FormEnCours)
+            System.Net.WebRequest.DefaultWebProxy = ClsProxy.Detection(TestProxy, "http://update.client-portal.example")
         Catch exc As Exception
         End Try
 

@@ -21,33 +21,33 @@ Module Logo
 
             Dim ResourceBase As ResourceManager = ResourceManager.CreateFileBasedResourceManager("images", Application.StartupPath, Nothing)
 
-            Dim strIcone, strLogo, strLogoTaille_Trois_Zero, strNomBandeau As String
+            Dim strIcone, strLogo, strLogoLancement, strNomBandeau As String
             strIcone = Nothing
             strLogo = Nothing
-            strLogoTaille_Trois_Zero = Nothing
+            strLogoLancement = Nothing
             strNomBandeau = Nothing
 
             Select Case gintLogoPackage
                 Case 0 To 9
                     strIcone = "Icone0" & gintLogoPackage.ToString & "32"
                     strLogo = "accueil_logo_0" & gintLogoPackage.ToString()
-                    strLogoTaille_Trois_Zero = "_accueil_logo_0" & gintLogoPackage.ToString
+                    strLogoLancement = "_accueil_logo_0" & gintLogoPackage.ToString
                     strNomBandeau = "bandeau_0" & gintLogoPackage.ToString
                 Case Is >= 10
                     strIcone = "Icone" & gintLogoPackage.ToString & "32"
                     strLogo = "accueil_logo_" & gintLogoPackage.ToString()
-                    strLogoTaille_Trois_Zero = "_accueil_logo_" & gintLogoPackage.ToString
+                    strLogoLancement = "_accueil_logo_" & gintLogoPackage.ToString
                     strNomBandeau = "bandeau_" & gintLogoPackage.ToString
                 Case Else
                     strIcone = "Icone0032"
                     strLogo = "accueil_logo_00"
-                    strLogoTaille_Trois_Zero = "_accueil_logo_00"
+                    strLogoLancement = "_accueil_logo_00"
                     strNomBandeau = "bandeau_00"
             End Select
 
             IconeSuiteEntreprise = CType(ResourceBase.GetObject(strIcone), Icon)
             LogoSuiteEntreprise = CType(ResourceBase.GetObject(strLogo), Image)
-            LogoLancement = CType(ResourceBase.GetObject(strLogoTaille_Trois_Zero), Image)
+            LogoLancement = CType(ResourceBase.GetObject(strLogoLancement), Image)
             LogoBandeau = CType(ResourceBase.GetObject(strNomBandeau), Image)
 
         Catch ex As Exception

@@ -57,7 +57,7 @@ Public Class ZipClass
     Public Function ZipDecompresserFichier(ByVal mstrRepertoireDeRestauration As String) As Boolean
         Dim RepertoireDeRestauration As DiskFolder
         Dim RepertoireCourant As DiskFolder
-        Dim strFichierTrouve As AbstractFile
+        Dim FichierTrouve As AbstractFile
         Dim ListeFichiersDansArchive As Xceed.FileSystem.AbstractFile()
         ' Décompression de l'archive
         'test existe archive
@@ -73,14 +73,14 @@ Public Class ZipClass
             'initialisation du répertoire courant
             RepertoireCourant = New DiskFolder(System.Windows.Forms.Application.StartupPath)
             'parcours de la liste des fichiers dans le ZIP 
-            For Each strFichierTrouve In ListeFichiersDansArchive
+            For Each FichierTrouve In ListeFichiersDansArchive
                 ' EndUpdate sits in Finally so each update is closed even when MoveTo throws. The
                 ' error then reaches the outer Catch, and files moved before it stay moved.
                 Try
                     'debut de l'operation de maj de l'archive
                     FichierZip.BeginUpdate(FichierZipEvents, Nothing)
                     'deplacement du fichier dela racine de l'archive vers le repertoitre en cours
-                    strFichierTrouve.MoveTo(FichierZipEvents, Nothing, RepertoireDeRestauration, True)
+                    FichierTrouve.MoveTo(FichierZipEvents, Nothing, RepertoireDeRestauration, True)
                 Finally
                     'fin d'operation de maj du fichier
                     FichierZip.EndUpdate(FichierZipEvents, Nothing)
@@ -101,7 +101,7 @@ Public Class ZipClass
     End Function
     Public Function ListeFichierDansZIP() As String()
         Dim i As Integer
-        Dim strFichierTrouve As AbstractFile
+        Dim FichierTrouve As AbstractFile
         Dim ListeFichiersDansArchive As Xceed.FileSystem.AbstractFile()
         'recuperer la liste des fichiers dans le zip
         ListeFichiersDansArchive = Me.FichierZip.GetFiles(FichierZipEvents, Nothing, True)
@@ -109,9 +109,9 @@ Public Class ZipClass
         ' For an empty archive the upper bound is -1, which gives an empty array.
         Dim strListe(ListeFichiersDansArchive.Length - 1) As String
         'peupler le tableau avec les noms des fichiers 
-        For Each strFichierTrouve In ListeFichiersDansArchive
+        For Each FichierTrouve In ListeFichiersDansArchive
             ' Names keep the order returned by GetFiles.
-            strListe.SetValue(strFichierTrouve.Name, i)
+            strListe.SetValue(FichierTrouve.Name, i)
             i += 1
         Next
         Return strListe
@@ -125,20 +125,20 @@ Public Class ZipClass
         End If
     End Sub
 
-    Private Sub FichierEvents_ItemProgression(ByVal sender As Object, ByVal e As Xceed.FileSystem.ItemProgressionEventArgs) Handles FichierZipEvents.ItemProgression
+    Private Sub FichierZipEvents_ItemProgression(ByVal sender As Object, ByVal e As Xceed.FileSystem.ItemProgressionEventArgs) Handles FichierZipEvents.ItemProgression
         ' Holds only the name of the latest item reported.
         strItemTraitee = e.CurrentItem.Name
     End Sub
     Public Sub Ecrit_Log_ZIP(ByRef Msg As String)
         ' Any error while writing the log is ignored, so logging never raises to the caller.
         On Error Resume Next
-        Dim won As Object
-        won = FreeFile()
+        Dim FichierLog As Object
+        FichierLog = FreeFile()
         ' Append adds each message to the end of logZIP.txt in the application folder and creates
         ' the file if it is absent.
-        FileOpen(won, Application.StartupPath & "\logZIP.txt", OpenMode.Append)
-        PrintLine(won, Date.Now() & " " & Msg)
-        FileClose(won)
+        FileOpen(FichierLog, Application.StartupPath & "\logZIP.txt", OpenMode.Append)
+        PrintLine(FichierLog, Date.Now() & " " & Msg)
+        FileClose(FichierLog)
     End Sub
 #End Region
 
