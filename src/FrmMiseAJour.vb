@@ -46,7 +46,7 @@ Public Class FrmMiseAJour
             Application.DoEvents()
 
             If Mode <> "SILENT" Then
-                Do While DetectionProcess("Suite Entreprise")
+                Do While DetectionProcess(ProcessGE)
                     'Si on ne souhaite pas réinstaller les données on bloque l'installation du fichier de mise à jour
                     If Not blInstall_donnees Then
 
@@ -76,7 +76,7 @@ Public Class FrmMiseAJour
             End If
 
             'enregistre la derniere mise à jour
-            EcrireFichierINI(IniFile, "GENERAL", "DernMiseAJour", CStr((DateTime.Now.Month) & "/" & (DateTime.Now.Day) & "/" & (DateTime.Now).Year))
+            EcrireFichierINI(IniFile, "GENERAL", "DernMiseAJour", DateTime.Now.Month & "/" & DateTime.Now.Day & "/" & DateTime.Now.Year)
             'flag vrai avant de lancer la détection du proxy
             gBlnAttenteForm = True
             BgwReception.ReportProgress(-3, New Object() {Me, True})
@@ -144,7 +144,7 @@ Public Class FrmMiseAJour
 
                 'tantque vrai, on loop car on rentre en file d'attente
 
-                Dim Attente As Long = 10000
+                Dim Attente As Long = CST_TEMPS_FILE_ATTENTE_DEFAUT
 
                 Do
                     If Interruption_Utilisateur = True Then
@@ -194,7 +194,7 @@ Public Class FrmMiseAJour
                         'le flag d'installation passe à vrai
                         MAJNBEssais(0)
                         MAJFaireInstallation(1)
-                        If Not DetectionProcess("Suite Entreprise") Then
+                        If Not DetectionProcess(ProcessGE) Then
                             Dim result As DialogResult = xtraMessageBox.Show("Le téléchargement des mises à jour est terminé." & vbNewLine & "Voulez-vous lancer l'installation maintenant ?", "TurboUpdate v2", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                             If result = DialogResult.Yes Then
                                 Shell(Application.ExecutablePath & " /NODETECT", AppWinStyle.NormalFocus, False, -1)
