@@ -555,9 +555,8 @@ Module DiversTurboUpdate
         Dim strValeur As String = StrDefault
         Try
             Dim sb As New StringBuilder(MAX_ENTRY)
-            Dim length As Int32
 
-            length = GetPrivateProfileString(Entete, Variable, strValeur, sb, MAX_ENTRY, strCheminFichier)
+            GetPrivateProfileString(Entete, Variable, strValeur, sb, MAX_ENTRY, strCheminFichier)
 
             LireFichierINI = sb.ToString()
         Catch ex As Exception

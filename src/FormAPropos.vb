@@ -24,12 +24,9 @@ Partial Public Class FormAPropos
     End Sub
 
     Private Sub FormAPropos_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim lstrVersion As String
-
         Me.Lblnum_serie.Text = DiversTurboUpdate.GConfigXMLSe.NUM_SERIE
 
-        lstrVersion = System.Windows.Forms.Application.ProductVersion
-        Me.lblVersion.Text = lstrVersion
+        Me.lblVersion.Text = System.Windows.Forms.Application.ProductVersion
 
         lblUtil2.Text = System.Windows.Forms.SystemInformation.ComputerName
 
@@ -44,13 +41,10 @@ Partial Public Class FormAPropos
 
     Private Sub lbURLGroupe_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lbURLGroupe.LinkClicked
 
-        Dim lstrAdresseWeb As String
-
-        lstrAdresseWeb = lbURLGroupe.Text
         Try
             ' Any failure to launch the link is ignored, so the dialog stays open without an
             ' error.
-            System.Diagnostics.Process.Start(lstrAdresseWeb)
+            System.Diagnostics.Process.Start(lbURLGroupe.Text)
         Catch ex As Exception
         End Try
 

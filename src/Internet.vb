@@ -20,7 +20,6 @@ Module Internet
         Dim streamResponse As IO.Stream = Nothing
         Dim i As Integer
         Dim strReturnURL As String
-        Dim bErreur As Boolean = False
 
         strReturnURL = ""
 
@@ -47,7 +46,6 @@ Module Internet
 
             Loop Until nbread = 0
 
-            bErreur = True
             streamResponse.Close()
             myHttpWebResponse.Close()
             Ecrit_Log("OK " & strURL & " " & strReturnURL)
