@@ -46,8 +46,6 @@ Module Internet
 
             Loop Until nbread = 0
 
-            streamResponse.Close()
-            myHttpWebResponse.Close()
             Ecrit_Log("OK " & strURL & " " & strReturnURL)
 
         Catch ex As WebException
@@ -230,8 +228,6 @@ Module Internet
             bSuccess = True
             clsDonneesUtilisateurAAfficherFrmMiseAJour.EnableProgressBar1 = False
             FormMiseAjour.BgwReception.ReportProgress(pourcentage, clsDonneesUtilisateurAAfficherFrmMiseAJour)
-            streamResponse.Close()
-            fileResultBase.Close()
 
         Catch ex As WebException
             If InStr(ex.Message, "407") Then
